@@ -91,10 +91,13 @@ Public Class Form1
                         HeaderColumns.Add(colHeader)
                     Else
                         HeaderColumns.Add(colHeader)
-                        ' A sample name that appears twice makes Add throw, and nothing in this
-                        ' function catches it.
-                        seqDictBinary.Add(colHeader, "")
-                        seqDictMultiState.Add(colHeader, "")
+                        Try
+                            seqDictBinary.Add(colHeader, "")
+                            seqDictMultiState.Add(colHeader, "")
+                        Catch ex As Exception
+                            MsgBox("Error:" & vbNewLine & ex.Message)
+                            Exit Function
+                        End Try
                     End If
                 Next
                 Exit For

@@ -34,19 +34,19 @@ Public Class Form1Tests
     Private Function ConvertPath(path As String) As Integer
         Control("txtVCF").Text = path
         Dim closed As New List(Of Form)
-        Dim closer As New Timer With {.Interval = 50}
-        AddHandler closer.Tick,
-            Sub()
-                For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If open IsNot form AndAlso Not closed.Contains(open) Then
-                        closed.Add(open)
-                        open.Close()
-                    End If
-                Next
-            End Sub
-        closer.Start()
-        Control("butConvert").PerformClick()
-        closer.Dispose()
+        Using closer As New Timer With {.Interval = 50}
+            AddHandler closer.Tick,
+                Sub()
+                    For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
+                        If open IsNot form AndAlso Not closed.Contains(open) Then
+                            closed.Add(open)
+                            open.Close()
+                        End If
+                    Next
+                End Sub
+            closer.Start()
+            Control("butConvert").PerformClick()
+        End Using
         Return closed.Count
     End Function
 
@@ -110,6 +110,15 @@ Public Class Form1Tests
     Public Sub ACallWithNoAlleleNumberStopsTheConversion()
         Assert.Equal(1, ConvertCalls(Calls.Replace("0/0:10", "./.")))
         Assert.Empty(Directory.GetFiles(folder, "*.rdf"))
+    End Sub
+
+    <Fact>
+    Public Sub ASampleNamedTwiceIsReportedAndTheFormStaysUsable()
+        Assert.Equal(1, ConvertCalls(Calls.Replace("S2 S3", "S1 S3")))
+        Assert.Empty(Directory.GetFiles(folder, "*.rdf"))
+        Assert.Equal("", Control("txtVCF").Text)
+        Assert.False(Control("butConvert").Enabled)
+        Assert.True(Control("butBrowse").Enabled)
     End Sub
 
     <Fact>
