@@ -56,8 +56,7 @@ Public Class Form1
 
         ' AndAlso runs each step only if the one before it returned True.
         If ImportTextFile(txtVCF, ImportVCFFile) AndAlso CheckHeaders() AndAlso ParseVCFData() Then
-            WriteRDF(txtVCF)
-            MsgBox("RDF conversion completed.", vbInformation, Nothing)
+            If WriteRDF(txtVCF) Then MsgBox("RDF conversion completed.", vbInformation, Nothing)
         End If
 
         Me.Cursor = Cursors.Default
@@ -85,9 +84,9 @@ Public Class Form1
                 For column As Integer = 0 To ImportVCFFile(row).Length - 1
                     colHeader = ImportVCFFile(row).GetValue(column).ToString
                     If colHeader = "#CHROM" Then colHeader = "CHROM"
-                    ' Matching is by substring of this list, so any header text found inside it is
-                    ' kept as a fixed column and gets no sequence.
-                    If "CHROM POS ID REF ALT QUAL FILTER INFO FORMAT".Contains(colHeader) Then
+                    ' Only a header that is one of these words is kept as a fixed column and gets no
+                    ' sequence.
+                    If "CHROM POS ID REF ALT QUAL FILTER INFO FORMAT".Split(" ").Contains(colHeader) Then
                         HeaderColumns.Add(colHeader)
                     Else
                         HeaderColumns.Add(colHeader)
@@ -151,11 +150,16 @@ Public Class Form1
 
                         Case Else
                             currentExcelColumn = HeaderColumns(column).Trim
-                            If Not "ID QUAL FILTER INFO FORMAT".Contains(currentExcelColumn) Then
+                            If Not "ID QUAL FILTER INFO FORMAT".Split(" ").Contains(currentExcelColumn) Then
                                 ' Only the genotype before the first colon is used, e.g.
-                                ' "0/1:35:99" gives "0/1".
-                                seqPosCode = ImportVCFFile(row).GetValue(column).ToString.Trim.Split(":")(0)
-                                If seqPosCode = "0/0" Or seqPosCode = "0|0" Then
+                                ' "0/1:35:99" gives "0/1"; a missing allele at either end is
+                                ' dropped, e.g. "./1" gives "1", and "./." gives "".
+                                seqPosCode = ImportVCFFile(row).GetValue(column).ToString.Trim.Split(":")(0).Trim("."c, "/"c, "|"c)
+                                If seqPosCode = "" Then
+                                    ' A call with no allele is written as missing data.
+                                    seqDictBinary(currentExcelColumn) = seqDictBinary(currentExcelColumn) & "?"
+                                    seqDictMultiState(currentExcelColumn) = seqDictMultiState(currentExcelColumn) & "N"
+                                ElseIf seqPosCode = "0/0" Or seqPosCode = "0|0" Or seqPosCode = "0" Then
                                     seqDictBinary(currentExcelColumn) = seqDictBinary(currentExcelColumn) & "0"
                                     seqDictMultiState(currentExcelColumn) = seqDictMultiState(currentExcelColumn) & currentRef
                                 Else
@@ -167,9 +171,7 @@ Public Class Form1
                                     End If
                                     If sample(0) = "0" Then
                                         ' The allele number picks from ALT counting from 1, e.g.
-                                        ' GT "0/2" with ALT "T,G" gives Alt(1) = "G". A call like
-                                        ' "./." has no numeric allele, so the conversion throws
-                                        ' and the catch below ends parsing.
+                                        ' GT "0/2" with ALT "T,G" gives Alt(1) = "G".
                                         seqDictMultiState(currentExcelColumn) = seqDictMultiState(currentExcelColumn) & Alt(sample(1) - 1)
                                     Else
                                         ' When the first allele is not 0 it wins, e.g. "1/2" takes
@@ -204,18 +206,18 @@ Public Class Form1
 
     End Function
 
-    Private Sub WriteRDF(ByRef txt As TextBox)
+    Private Function WriteRDF(ByRef txt As TextBox) As Boolean
 
         Dim Fileparts() As String = txt.Text.Trim.Split(".")
         Dim FileName As String = ""
         Dim mutationID As Integer = 0
 
         ' Everything after the last dot is dropped, e.g. "C:\data\run.v1.vcf" gives
-        ' "C:\data\run.v1".
+        ' "C:\data\run.v1"; a file name with no dot is kept whole.
         For i As Integer = 0 To Fileparts.Length - 2
             FileName &= "." & Fileparts(i)
         Next
-        FileName = FileName.Substring(1)
+        FileName = If(Path.GetFileName(txt.Text.Trim).Contains("."), FileName.Substring(1), txt.Text.Trim)
 
         Try
             Dim sb As New System.Text.StringBuilder
@@ -257,9 +259,11 @@ Public Class Form1
 
         Catch ex As Exception
             MsgBox("Cannot write RDF file:" & vbNewLine & ex.Message, MsgBoxStyle.Critical, My.Application.Info.ProductName)
+            Exit Function
         End Try
+        Return True
 
-    End Sub
+    End Function
 
     Private Function FileExists(ByRef txt As TextBox) As Boolean
 

@@ -12,6 +12,9 @@ Public Class Form1Tests
 1 200 rs2 C T 50 PASS . GT 0|0 1/1 0/1
 2 50 rs3 G A,C 50 PASS . GT 0/2 0/0 2|1"
 
+    ' The first four lines of either output for Calls.
+    Private Shared ReadOnly head As String() = {"  ;2.0", "CHR1_100;CHR1_200;CHR2_50;", "1;2;3;", "10;10;10;"}
+
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
     Private ReadOnly vcf As String = Path.Combine(folder, "calls.vcf")
     Private ReadOnly form As New Form1()
@@ -65,7 +68,6 @@ Public Class Form1Tests
 
         Assert.Equal(1, ConvertCalls(Calls))
 
-        Dim head As String() = {"  ;2.0", "CHR1_100;CHR1_200;CHR2_50;", "1;2;3;", "10;10;10;"}
         Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "101", ">2;1;S2;;;", "110", ">3;1;S3;;;", "011"}).ToArray()),
                      File.ReadAllText(Path.Combine(folder, "calls_binary.rdf")))
         Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "GCC", ">2;1;S2;;;", "GTG", ">3;1;S3;;;", "ATC"}).ToArray()),
@@ -107,9 +109,15 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub ACallWithNoAlleleNumberStopsTheConversion()
-        Assert.Equal(1, ConvertCalls(Calls.Replace("0/0:10", "./.")))
-        Assert.Empty(Directory.GetFiles(folder, "*.rdf"))
+    Public Sub ConvertsMissingAndHaploidCalls()
+        Control("chkRDFmultistate").Checked = True
+
+        Assert.Equal(1, ConvertCalls(Calls.Replace("0/0:10", "./.").Replace("0|0", "0")))
+
+        Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "101", ">2;1;S2;;;", "110", ">3;1;S3;;;", "?11"}).ToArray()),
+                     File.ReadAllText(Path.Combine(folder, "calls_binary.rdf")))
+        Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "GCC", ">2;1;S2;;;", "GTG", ">3;1;S3;;;", "NTC"}).ToArray()),
+                     File.ReadAllText(Path.Combine(folder, "calls_multistate.rdf")))
     End Sub
 
     <Fact>
