@@ -12,9 +12,6 @@ Public Class Form1Tests
 1 200 rs2 C T 50 PASS . GT 0|0 1/1 0/1
 2 50 rs3 G A,C 50 PASS . GT 0/2 0/0 2|1"
 
-    ' The first four lines of either output for Calls.
-    Private Shared ReadOnly head As String() = {"  ;2.0", "CHR1_100;CHR1_200;CHR2_50;", "1;2;3;", "10;10;10;"}
-
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
     Private ReadOnly vcf As String = Path.Combine(folder, "calls.vcf")
     Private ReadOnly form As New Form1()
@@ -58,9 +55,17 @@ Public Class Form1Tests
         Return ConvertPath(vcf)
     End Function
 
-    Private Shared Function Rdf(ParamArray lines As String()) As String
-        Return String.Join(Environment.NewLine, lines) & Environment.NewLine
-    End Function
+    ' Checks calls_<output>.rdf for Calls: the four head lines, then samples S1, S2 and S3, each
+    ' with its sequence.
+    Private Sub AssertRdf(output As String, ParamArray sequences As String())
+        Dim lines As New List(Of String) From {"  ;2.0", "CHR1_100;CHR1_200;CHR2_50;", "1;2;3;", "10;10;10;"}
+        For i As Integer = 1 To sequences.Length
+            lines.Add(">" & i & ";1;S" & i & ";;;")
+            lines.Add(sequences(i - 1))
+        Next
+        Assert.Equal(String.Join(Environment.NewLine, lines) & Environment.NewLine,
+                     File.ReadAllText(Path.Combine(folder, "calls_" & output & ".rdf")))
+    End Sub
 
     <Fact>
     Public Sub ConvertsToBinaryAndMultistateRdf()
@@ -68,10 +73,8 @@ Public Class Form1Tests
 
         Assert.Equal(1, ConvertCalls(Calls))
 
-        Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "101", ">2;1;S2;;;", "110", ">3;1;S3;;;", "011"}).ToArray()),
-                     File.ReadAllText(Path.Combine(folder, "calls_binary.rdf")))
-        Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "GCC", ">2;1;S2;;;", "GTG", ">3;1;S3;;;", "ATC"}).ToArray()),
-                     File.ReadAllText(Path.Combine(folder, "calls_multistate.rdf")))
+        AssertRdf("binary", "101", "110", "011")
+        AssertRdf("multistate", "GCC", "GTG", "ATC")
     End Sub
 
     <Fact>
@@ -114,10 +117,8 @@ Public Class Form1Tests
 
         Assert.Equal(1, ConvertCalls(Calls.Replace("0/0:10", "./.").Replace("0|0", "0")))
 
-        Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "101", ">2;1;S2;;;", "110", ">3;1;S3;;;", "?11"}).ToArray()),
-                     File.ReadAllText(Path.Combine(folder, "calls_binary.rdf")))
-        Assert.Equal(Rdf(head.Concat({">1;1;S1;;;", "GCC", ">2;1;S2;;;", "GTG", ">3;1;S3;;;", "NTC"}).ToArray()),
-                     File.ReadAllText(Path.Combine(folder, "calls_multistate.rdf")))
+        AssertRdf("binary", "101", "110", "?11")
+        AssertRdf("multistate", "GCC", "GTG", "NTC")
     End Sub
 
     <Fact>
