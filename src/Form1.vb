@@ -116,7 +116,7 @@ Public Class Form1
         Dim mutationID As Integer = 0
         Dim mutationWeight As String = "10;"
         Dim currentRef As String = ""
-        Dim currentExcelColumn As String = ""
+        Dim currentHeader As String = ""
         Dim sample As String()
         Dim seqPosCode As String = ""
 
@@ -149,21 +149,21 @@ Public Class Form1
                             Alt = ImportVCFFile(row).GetValue(column).ToString.Trim.Split(",")
 
                         Case Else
-                            currentExcelColumn = HeaderColumns(column).Trim
-                            If Not "ID QUAL FILTER INFO FORMAT".Split(" ").Contains(currentExcelColumn) Then
+                            currentHeader = HeaderColumns(column).Trim
+                            If Not "ID QUAL FILTER INFO FORMAT".Split(" ").Contains(currentHeader) Then
                                 ' Only the genotype before the first colon is used, e.g.
                                 ' "0/1:35:99" gives "0/1"; a missing allele at either end is
                                 ' dropped, e.g. "./1" gives "1", and "./." gives "".
                                 seqPosCode = ImportVCFFile(row).GetValue(column).ToString.Trim.Split(":")(0).Trim("."c, "/"c, "|"c)
                                 If seqPosCode = "" Then
                                     ' A call with no allele is written as missing data.
-                                    seqDictBinary(currentExcelColumn) = seqDictBinary(currentExcelColumn) & "?"
-                                    seqDictMultiState(currentExcelColumn) = seqDictMultiState(currentExcelColumn) & "N"
+                                    seqDictBinary(currentHeader) = seqDictBinary(currentHeader) & "?"
+                                    seqDictMultiState(currentHeader) = seqDictMultiState(currentHeader) & "N"
                                 ElseIf seqPosCode = "0/0" Or seqPosCode = "0|0" Or seqPosCode = "0" Then
-                                    seqDictBinary(currentExcelColumn) = seqDictBinary(currentExcelColumn) & "0"
-                                    seqDictMultiState(currentExcelColumn) = seqDictMultiState(currentExcelColumn) & currentRef
+                                    seqDictBinary(currentHeader) = seqDictBinary(currentHeader) & "0"
+                                    seqDictMultiState(currentHeader) = seqDictMultiState(currentHeader) & currentRef
                                 Else
-                                    seqDictBinary(currentExcelColumn) = seqDictBinary(currentExcelColumn) & "1"
+                                    seqDictBinary(currentHeader) = seqDictBinary(currentHeader) & "1"
                                     If seqPosCode.Contains("|") Then
                                         sample = seqPosCode.Split("|")
                                     Else
@@ -172,11 +172,11 @@ Public Class Form1
                                     If sample(0) = "0" Then
                                         ' The allele number picks from ALT counting from 1, e.g.
                                         ' GT "0/2" with ALT "T,G" gives Alt(1) = "G".
-                                        seqDictMultiState(currentExcelColumn) = seqDictMultiState(currentExcelColumn) & Alt(sample(1) - 1)
+                                        seqDictMultiState(currentHeader) = seqDictMultiState(currentHeader) & Alt(sample(1) - 1)
                                     Else
                                         ' When the first allele is not 0 it wins, e.g. "1/2" takes
                                         ' "T".
-                                        seqDictMultiState(currentExcelColumn) = seqDictMultiState(currentExcelColumn) & Alt(sample(0) - 1)
+                                        seqDictMultiState(currentHeader) = seqDictMultiState(currentHeader) & Alt(sample(0) - 1)
                                     End If
                                 End If
                             End If
@@ -210,7 +210,7 @@ Public Class Form1
 
         Dim Fileparts() As String = txt.Text.Trim.Split(".")
         Dim FileName As String = ""
-        Dim mutationID As Integer = 0
+        Dim sequenceID As Integer = 0
 
         ' Everything after the last dot is dropped, e.g. "C:\data\run.v1.vcf" gives
         ' "C:\data\run.v1"; a file name with no dot is kept whole.
@@ -223,16 +223,16 @@ Public Class Form1
             Dim sb As New System.Text.StringBuilder
             If chkRDFbinary.Checked = True Then
 
-                mutationID = 0
+                sequenceID = 0
                 sb.Length = 0
                 sb.AppendLine("  ;2.0")
                 sb.AppendLine(mutationString)
                 sb.AppendLine(mutationIDString)
                 sb.AppendLine(mutationWeightString)
-                For Each sequence In seqDictBinary.Keys
-                    mutationID += 1
-                    sb.AppendLine(">" & mutationID & ";1;" & sequence & ";;;")
-                    sb.AppendLine(seqDictBinary(sequence))
+                For Each sampleName In seqDictBinary.Keys
+                    sequenceID += 1
+                    sb.AppendLine(">" & sequenceID & ";1;" & sampleName & ";;;")
+                    sb.AppendLine(seqDictBinary(sampleName))
                 Next
                 ' The file is written beside the source and replaces any existing file of that
                 ' name.
@@ -242,16 +242,16 @@ Public Class Form1
 
             If chkRDFmultistate.Checked = True Then
 
-                mutationID = 0
+                sequenceID = 0
                 sb.Length = 0
                 sb.AppendLine("  ;2.0")
                 sb.AppendLine(mutationString)
                 sb.AppendLine(mutationIDString)
                 sb.AppendLine(mutationWeightString)
-                For Each sequence In seqDictMultiState.Keys
-                    mutationID += 1
-                    sb.AppendLine(">" & mutationID & ";1;" & sequence & ";;;")
-                    sb.AppendLine(seqDictMultiState(sequence))
+                For Each sampleName In seqDictMultiState.Keys
+                    sequenceID += 1
+                    sb.AppendLine(">" & sequenceID & ";1;" & sampleName & ";;;")
+                    sb.AppendLine(seqDictMultiState(sampleName))
                 Next
                 System.IO.File.WriteAllText(FileName & "_" & "multistate" & ".rdf", sb.ToString)
 
