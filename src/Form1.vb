@@ -70,7 +70,6 @@ Public Class Form1
     Private Function CheckHeaders() As Boolean
 
         Dim Results As Boolean = False
-        Dim Headerline As Integer = 0
         Dim colHeader As String = ""
 
         'Individual columns
@@ -79,10 +78,10 @@ Public Class Form1
         For row As Integer = 0 To ImportVCFFile.Count - 1
             ' Only the first row whose first field is "#chrom", in any case, counts as the header;
             ' data starts on the next row.
-            If ImportVCFFile(row).GetValue(0).ToString.ToLower = "#chrom" Then
+            If ImportVCFFile(row)(0).ToLower = "#chrom" Then
                 dataLine = row + 1
                 For column As Integer = 0 To ImportVCFFile(row).Length - 1
-                    colHeader = ImportVCFFile(row).GetValue(column).ToString
+                    colHeader = ImportVCFFile(row)(column)
                     If colHeader = "#CHROM" Then colHeader = "CHROM"
                     ' Only a header that is one of these words is kept as a fixed column and gets no
                     ' sequence.
@@ -135,18 +134,18 @@ Public Class Form1
                         Case "CHROM"
                             ' CHROM resets the label and POS appends to it, so CHROM must come
                             ' first. For example, "1" and "12345" give "CHR1_12345;".
-                            mutation = "CHR" & ImportVCFFile(row).GetValue(column).ToString.Trim
+                            mutation = "CHR" & ImportVCFFile(row)(column).Trim
 
                         Case "POS"
-                            mutation = mutation & "_" & ImportVCFFile(row).GetValue(column).ToString.Trim & ";"
+                            mutation = mutation & "_" & ImportVCFFile(row)(column).Trim & ";"
 
                         Case "REF"
                             ' Sample columns read currentRef and Alt from this row, so REF and ALT
                             ' must come before them in the header order.
-                            currentRef = ImportVCFFile(row).GetValue(column).ToString.Trim
+                            currentRef = ImportVCFFile(row)(column).Trim
 
                         Case "ALT"
-                            Alt = ImportVCFFile(row).GetValue(column).ToString.Trim.Split(",")
+                            Alt = ImportVCFFile(row)(column).Trim.Split(",")
 
                         Case Else
                             currentHeader = HeaderColumns(column).Trim
@@ -154,7 +153,7 @@ Public Class Form1
                                 ' Only the genotype before the first colon is used, e.g.
                                 ' "0/1:35:99" gives "0/1"; a missing allele at either end is
                                 ' dropped, e.g. "./1" gives "1", and "./." gives "".
-                                seqPosCode = ImportVCFFile(row).GetValue(column).ToString.Trim.Split(":")(0).Trim("."c, "/"c, "|"c)
+                                seqPosCode = ImportVCFFile(row)(column).Trim.Split(":")(0).Trim("."c, "/"c, "|"c)
                                 If seqPosCode = "" Then
                                     ' A call with no allele is written as missing data.
                                     seqDictBinary(currentHeader) = seqDictBinary(currentHeader) & "?"
@@ -194,7 +193,7 @@ Public Class Form1
 
             ' Each data row gets one ID and a weight of 10.
             mutationID += 1
-            mutationIDString &= CStr(mutationID) & ";"
+            mutationIDString &= mutationID & ";"
 
             mutationString &= mutation
             mutationWeightString &= mutationWeight
